@@ -1,0 +1,67 @@
+#Region " HighResTimer "
+Namespace App.Timing
+	''' <summary>
+	''' Encapsulates the 64-bit timer functions.
+	''' </summary>
+	Class HighResTimer
+		'
+		' KERNEL32.DLL EntryPoint for performance counter.
+		'
+		Private Declare Function QueryPerformanceCounter Lib "Kernel32.dll" Alias "QueryPerformanceCounter" (ByRef counter As Long) As Boolean
+		'
+		' KERNEL32.DLL Entry Point for the frequency.
+		'
+		Private Declare Function QueryPerformanceFrequency Lib "Kernel32.dll" Alias "QueryPerformanceFrequency" (ByRef frequency As Long) As Boolean
+
+#Region "Private Member"
+		Private m_llPerfStart As Long
+		Private m_llPerfStop As Long
+		Private m_llPerfFreq As Long
+#End Region
+
+		''' <summary>
+		''' Start counter
+		''' </summary>
+		Public Sub Start()
+			SleepFor(0)
+			QueryPerformanceCounter(m_llPerfStart)
+		End Sub
+
+		''' <summary>
+		''' Stop counter
+		''' </summary>
+		Public Sub [Stop]()
+			QueryPerformanceCounter(m_llPerfStop)
+		End Sub
+
+		''' <summary>
+		''' Return Elapsed time from Start to Stop
+		''' </summary>
+		''' <returns>Elapsed time in seconds</returns>
+		Public Function GetElapsedSeconds() As Double
+			Return CDbl(m_llPerfStop - m_llPerfStart) / CDbl(m_llPerfFreq)
+		End Function
+
+#Region "Construction and Destruction"
+		''' <summary>
+		''' Init member
+		''' </summary>
+		Public Sub New()
+			QueryPerformanceFrequency(m_llPerfFreq)
+		End Sub
+#End Region
+
+		Friend Shared Sub SleepFor(ByVal milliseconds As Integer)
+			System.Threading.Thread.Sleep(milliseconds)
+		End Sub
+
+		Friend Shared Function AlwaysTrue() As Boolean
+			Return True
+		End Function
+
+		Friend Shared Function AlwaysFalse() As Boolean
+			Return False
+		End Function
+	End Class
+End Namespace
+#End Region
