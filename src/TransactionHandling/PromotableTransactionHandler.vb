@@ -11,6 +11,11 @@ Implements IPromotableSinglePhaseNotification, ITransactionPromoter
 
     Private simpleTransaction As MySql.Data.MySqlClient.MySqlTransaction
 
+    Public Sub New(ByVal connection As MySql.Data.MySqlClient.MySqlConnection, ByVal baseTransaction As Transaction)
+        Me.connection = connection
+        Me.baseTransaction = baseTransaction
+    End Sub
+
     Public Function GetTransaction() As Transaction
         Return baseTransaction
     End Function

@@ -3,7 +3,7 @@ Namespace MySql.Data.MySqlClient
 #Region "Enumerations"
 
 Public Enum MySqlConnectionProtocol As Integer
-    Sockets
+    Sockets = 1
     NamedPipe
     UnixSocket
     SharedMemory

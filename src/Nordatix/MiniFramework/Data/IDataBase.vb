@@ -14,7 +14,7 @@ Namespace Nordatix.MiniFramework.Data
         Property Password() As String
         Property [Option]() As String
         Property Port() As String
-        Property query() As String
+        Property QueryText() As String
         ReadOnly Property AffectedRow() As Int32
         ReadOnly Property ScalarValue() As String
 

@@ -119,7 +119,7 @@ Partial Public Class MySql_db_class
         End If
 
         ' We can set the Sql statement
-        query = strQuery
+        QueryText = strQuery
 
         'Keep track of the current query type and command behavior
         queryType = qtype
@@ -151,18 +151,18 @@ Partial Public Class MySql_db_class
 
             ' If the command object hasn't been created then do it now
             If _command Is Nothing Then
-                _command = New MySqlCommand(query, CType(_connection, MySqlConnection))
+                _command = New MySqlCommand(QueryText, CType(_connection, MySqlConnection))
             Else
                 _command.Connection = _connection
                 ' Set the Query string inside the command object
-                _command.CommandText = query
+                _command.CommandText = QueryText
             End If
 
             '	If query fail then set curr_row_num to 0
             _returnCode = 0
 
             If Debug Then
-                Console.WriteLine(String.Concat(StringDecoder.cr(""), Environment.NewLine, StringDecoder.cr("cQB1AGUAcgB5ACAAPQAgAHsAMAB9AA=="), Environment.NewLine), query)
+                Console.WriteLine(String.Concat(StringDecoder.cr(""), Environment.NewLine, StringDecoder.cr("cQB1AGUAcgB5ACAAPQAgAHsAMAB9AA=="), Environment.NewLine), QueryText)
             End If
 
             OpeStart = Date.Now
@@ -188,7 +188,7 @@ Partial Public Class MySql_db_class
             Return True
 
         Catch ex As Exception
-            LogException(String.Concat(StringDecoder.cr("RQBSAFIATwBSACAAUQB1AGUAcgB5ACgAKQAgAG0AZQB0AGgAbwBkACEAIABQAHIAbwBiAGEAYgBpAGwAeQAgAGkAbgB2AGEAbABpAGQAIABTAFEATAAgAHEAdQBlAHIAeQAuACAAQwB1AHIAcgBlAG4AdAAgAHEAdQBlAHIAeQAgAHAAZQBuAGQAaQBuAGcAIABpAHMAOgA="), Environment.NewLine, query, Environment.NewLine), ex)
+            LogException(String.Concat(StringDecoder.cr("RQBSAFIATwBSACAAUQB1AGUAcgB5ACgAKQAgAG0AZQB0AGgAbwBkACEAIABQAHIAbwBiAGEAYgBpAGwAeQAgAGkAbgB2AGEAbABpAGQAIABTAFEATAAgAHEAdQBlAHIAeQAuACAAQwB1AHIAcgBlAG4AdAAgAHEAdQBlAHIAeQAgAHAAZQBuAGQAaQBuAGcAIABpAHMAOgA="), Environment.NewLine, QueryText, Environment.NewLine), ex)
             Return False
         End Try
     End Function
@@ -211,7 +211,7 @@ Partial Public Class MySql_db_class
         End If
 
         ' We can set the Sql statement
-        query = strQuery
+        QueryText = strQuery
 
         queryType = qtype
 
@@ -220,7 +220,7 @@ Partial Public Class MySql_db_class
 
         ' Order ADO.NET to run the query
         Try
-            Return Query(query, queryType, commandBehavior)
+            Return Query(QueryText, queryType, commandBehavior)
         Catch ex As Exception
             Throw New Exception(String.Concat(Environment.NewLine, StringDecoder.cr("TQB5AFMAcQBsAF8AZABiAF8AYwBsAGEAcwBzACAAZQByAHIAbwByADoAIAA="), Environment.NewLine), ex)
         End Try
@@ -245,12 +245,12 @@ Partial Public Class MySql_db_class
         End If
 
         ' We can set the Sql statement
-        query = strQuery
+        QueryText = strQuery
 
         queryType = DataReader 'valid for vbClass
         ' Order ADO.NET to run the query
         Try
-            Return Query(query, queryType)
+            Return Query(QueryText, queryType)
         Catch ex As Exception
             Throw New Exception(String.Concat(Environment.NewLine, StringDecoder.cr("TQB5AFMAcQBsAF8AZABiAF8AYwBsAGEAcwBzACAAZQByAHIAbwByADoAIAA="), Environment.NewLine), ex)
         End Try
@@ -384,14 +384,10 @@ Partial Public Class MySql_db_class
 
         Dim i As Integer
 
-        i = 1
+        i = 0
         Try
-            While _dataReader.Read() = True
-                If i < pos Then
-                    i = (i + 1)
-                Else
-                    Exit While
-                End If
+            While i < pos AndAlso _dataReader.Read() = True
+                i = (i + 1)
             End While
 
             'EOF before the position
@@ -432,7 +428,7 @@ Partial Public Class MySql_db_class
             Return ""
         End Try
     End Function
-    Public Overloads Function FieldValue(ByVal fieldname As String) As String Implements IDataBase.FieldValue
+    Public Overloads Function FieldValue(ByVal fieldname As String) As String Implements IDataBase.f
         Return Fetch(fieldname)
     End Function
 
@@ -458,7 +454,7 @@ Partial Public Class MySql_db_class
 
     End Function
 
-    Public Overloads Function FieldValue(ByVal fieldnum As Integer) As String Implements IDataBase.FieldValue
+    Public Overloads Function FieldValue(ByVal fieldnum As Integer) As String Implements IDataBase.f
         Return Fetch(fieldnum)
     End Function
 

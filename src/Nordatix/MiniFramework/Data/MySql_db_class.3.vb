@@ -207,5 +207,85 @@ Namespace Nordatix.MiniFramework.Data
             Return G_values
         End Function
 
+#Region " Helpers "
+        Friend Shared Function ConcatTwoStrings(ByVal first As Object, ByVal second As Object) As Object
+            Return String.Concat(first, second)
+        End Function
+
+        Friend Shared Function ConcatThreeStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object) As Object
+            Return String.Concat(first, second, third)
+        End Function
+
+        Friend Shared Function ConcatFourStrings(ByVal first As Object, ByVal second As Object, ByVal third As Object, ByVal fourth As Object) As Object
+            Return String.Concat(first, second, third, fourth)
+        End Function
+
+        Friend Shared Function ConcatStringArray(ByVal parts As Object) As Object
+            Return String.Concat(DirectCast(parts, String()))
+        End Function
+
+        Friend Shared Function SplitString(ByVal text As Object, ByVal separators As Char()) As Object
+            Return CStr(text).Split(separators)
+        End Function
+
+        Friend Shared Function CharFromString(ByVal text As Object) As Char
+            Return CStr(text).Chars(0)
+        End Function
+
+        Friend Shared Function StringEquals(ByVal first As Object, ByVal second As Object) As Boolean
+            Return String.Equals(CStr(first), CStr(second))
+        End Function
+
+        Friend Shared Function StringNotEquals(ByVal first As Object, ByVal second As Object) As Boolean
+            Return Not StringEquals(first, second)
+        End Function
+
+        Friend Shared Function TrimString(ByVal text As Object) As Object
+            Return CStr(text).Trim()
+        End Function
+
+        Friend Shared Function ToUpperString(ByVal text As Object) As Object
+            Return CStr(text).ToUpper()
+        End Function
+
+        Friend Shared Function SubstringFrom(ByVal text As Object, ByVal start As Integer) As Object
+            Return CStr(text).Substring(start)
+        End Function
+
+        Friend Shared Function SubstringRange(ByVal text As Object, ByVal start As Integer, ByVal length As Integer) As Object
+            Return CStr(text).Substring(start, length)
+        End Function
+
+        Friend Shared Function GetStringLength(ByVal text As Object) As Integer
+            Return CStr(text).Length
+        End Function
+
+        Friend Shared Function IndexOfString(ByVal text As Object, ByVal value As Object) As Integer
+            Return CStr(text).IndexOf(CStr(value))
+        End Function
+
+        Friend Shared Function ReplaceString(ByVal text As Object, ByVal oldValue As Object, ByVal newValue As Object) As Object
+            Return CStr(text).Replace(CStr(oldValue), CStr(newValue))
+        End Function
+
+        Friend Shared Function IsNullOrEmptyString(ByVal text As Object) As Boolean
+            Return String.IsNullOrEmpty(CStr(text))
+        End Function
+
+        Friend Shared Function GetFieldValue(ByVal field As Object, ByVal target As Object) As Object
+            Return DirectCast(field, FieldInfo).GetValue(target)
+        End Function
+
+        ''' <summary>The value trimmed and escaped for a quoted SQL literal.</summary>
+        Friend Shared Function CleanupText(ByVal text As Object) As Object
+            Return Global.MySql.Data.MySqlClient.MySqlHelper.EscapeString(CStr(text).Trim())
+        End Function
+
+        ''' <summary>True when the whole value matches the pattern (Visual Basic's Like).</summary>
+        Friend Shared Function MatchesPattern(ByVal value As Object, ByVal pattern As Object) As Boolean
+            Return CStr(value) Like CStr(pattern)
+        End Function
+#End Region
+
     End Class
 End Namespace

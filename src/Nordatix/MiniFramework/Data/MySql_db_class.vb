@@ -89,7 +89,7 @@ Namespace Nordatix.MiniFramework.Data
             End Set
         End Property
 
-        Public Property query() As String Implements IDataBase.query
+        Public Property QueryText() As String Implements IDataBase.QueryText
             Get
                 Return _queryText
             End Get
@@ -128,6 +128,10 @@ Namespace Nordatix.MiniFramework.Data
 #End Region
 
 #Region " Costructor "
+
+        Public Sub New()
+            InitializeFields()
+        End Sub
 
         ''' <summary>
         ''' By default INITIALIZE fields
@@ -362,6 +366,19 @@ Namespace Nordatix.MiniFramework.Data
             Return False
 
         End Function
+
+        Private Sub connection_StateChange(ByVal sender As Object, ByVal e As StateChangeEventArgs)
+            RaiseEvent OnConnectionStateChange(sender, e)
+        End Sub
+
+        Private Sub LogError(ByVal message As String)
+            App.Tracing.TraceLog.LogText(message)
+        End Sub
+
+        Private Sub LogException(ByVal message As String, ByVal ex As Exception)
+            App.Tracing.TraceLog.LogText(message)
+            App.Tracing.TraceLog.TraceException(ex)
+        End Sub
 
 #End Region
 

@@ -44,6 +44,21 @@ Public NotInheritable Class ProgressDialog
         Me.New(Text, CType(Nothing, System.Drawing.Icon), Style, Cancelable, StartMethod, Params)
     End Sub
 
+    Public Sub New(ByVal Text As String, ByVal Icon As System.Drawing.Icon, ByVal Style As ProgressBarStyle, ByVal Cancelable As Boolean, ByVal StartMethod As ProgressDialogStart, ByVal ParamArray Params As Object())
+        InitializeComponent()
+        Me.Text = Text
+        If Icon Is Nothing Then
+            Me.ShowIcon = False
+        Else
+            Me.Icon = Icon
+        End If
+        pbar.Style = Style
+        btnStop.Visible = Cancelable
+        PDStart = StartMethod
+        PDParams = Params
+        AddHandler UpdateProgress, AddressOf ProgressDialog_UpdateProgress
+    End Sub
+
 #End Region
 
 #Region "Public Methods"
