@@ -131,7 +131,8 @@ Public Class TrasmissionProtocol
     End Function
 
     ''' <summary>
-    ''' Adds the bytes to ReceivedBytesBuffer and tells whether a whole response is there.
+    ''' Adds the bytes to ReceivedBytesBuffer and tells whether a whole response is there; the
+    ''' bytes up to its end then leave the buffer.
     ''' </summary>
     Public Function GetResponse(ByVal response As Byte()) As ControlFlowInfo Implements ITrasmissionProtocol.GetResponse
         Dim received As New List(Of Byte)(ReceivedBytesBuffer)
@@ -159,6 +160,7 @@ Public Class TrasmissionProtocol
         Dim payload(Math.Max(length - startMarker.Length - endMarker.Length, 0) - 1) As Byte
         Array.Copy(whole, startMarker.Length, payload, 0, payload.Length)
         Me.Response = whole
+        ReceivedBytesBuffer = received.GetRange(start + length, received.Count - start - length).ToArray()
 
         If CRCEseguiCheck AndAlso Not ChecksumMatches(whole) Then
             Fail("Checksum error", "CRC")
