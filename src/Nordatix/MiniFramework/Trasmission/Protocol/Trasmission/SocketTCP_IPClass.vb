@@ -10,7 +10,8 @@ Namespace Nordatix.MiniFramework.Trasmission.Protocol.Trasmission
 Public Class SocketTCP_IPClass
     Inherits TrasmissionProtocol
 
-    Private ReadOnly remote As IPEndPoint
+    Private ReadOnly remotePort As String
+    Private ReadOnly remoteIP As IPAddress
     Private link As Socket
 
     Public Sub New(ByVal Port As String, ByVal IP As IPAddress, ByVal ReadTimeOut As Integer, ByVal WriteTimeOut As Integer,
@@ -19,7 +20,8 @@ Public Class SocketTCP_IPClass
         TimeOutRx = ReadTimeOut
         TimeOutTx = WriteTimeOut
         TimeOutConnection = ReadTimeOut
-        remote = New IPEndPoint(IP, CInt(Port))
+        remotePort = Port
+        remoteIP = IP
         link = LowLevelTrasmissionObject
     End Sub
 
@@ -27,7 +29,7 @@ Public Class SocketTCP_IPClass
         Try
             If link Is Nothing Then link = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
             If Not link.Connected Then
-                Dim attempt As IAsyncResult = link.BeginConnect(remote, Nothing, Nothing)
+                Dim attempt As IAsyncResult = link.BeginConnect(New IPEndPoint(remoteIP, CInt(remotePort)), Nothing, Nothing)
                 If Not attempt.AsyncWaitHandle.WaitOne(TimeOutConnection) Then
                     Close()
                     Return Fail("Not connected within TimeOutConnection", "TIMEOUT")
