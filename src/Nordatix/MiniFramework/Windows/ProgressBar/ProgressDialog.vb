@@ -100,7 +100,7 @@ Public NotInheritable Class ProgressDialog
                 Return (DirectCast(btnStop.Tag, System.Windows.Forms.DialogResult) = System.Windows.Forms.DialogResult.Cancel)
             Else
                 Dim Result As Boolean
-                Result = DirectCast(Me.Invoke(New CancelledGetter(Function() WasCancelled)), Boolean)
+                Result = DirectCast(Me.Invoke(New CancelledGetter(Function() Me.WasCancelled)), Boolean)
                 Return Result
             End If
         End Get
