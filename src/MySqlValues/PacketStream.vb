@@ -26,7 +26,7 @@ Namespace MySqlValues
             WriteBytes(bytes)
         End Sub
 
-        Public Sub WriteLength(ByVal length As Long)
+        Private Sub WriteLength(ByVal length As Long)
             If length < PacketKind.Code251 Then
                 baseStream.WriteByte(CByte(length))
             ElseIf length < &H10000L Then
