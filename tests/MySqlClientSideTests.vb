@@ -17,7 +17,7 @@ Public Class MySqlClientSideTests
         value.WriteValue(packet, False, 258UL, 0)
         Assert.Equal(BitConverter.GetBytes(258UL).Concat({3, AscW("2"c), AscW("5"c), AscW("8"c)}), buffer.ToArray())
 
-        Dim fields As Byte() = {1, 2, 2, 1, 3, 252, 3, 0, 9, 9, 9, 251, 7}
+        Dim fields As Byte() = {1, 2, 2, 1, 3, 252, 3, 0, 9, 9, 9, 251, 7, 5}
         packet = New PacketStream(New MemoryStream(fields))
         Assert.Equal(258UL, value.ReadValue(packet, 2, False).Value)
         Dim read As IMySqlValue = value.ReadValue(packet, -1, False)
@@ -26,6 +26,7 @@ Public Class MySqlClientSideTests
         Assert.Equal(-1L, packet.ReadFieldLength())
         Assert.Equal(7, packet.ReadByte())
         Assert.True(value.ReadValue(packet, 0, True).IsNull)
+        Assert.False(value.ReadValue(packet, 1, False).IsNull)
     End Sub
 
     <Fact>

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports MySql.Data.MySqlClient
 Imports Nordatix.MiniFramework.Data
 
@@ -126,6 +127,8 @@ Public Class MySqlDbClassTests
     Public Sub FailuresGiveFalse()
         Using db As New MySql_db_class()
             Assert.False(db.Query("SELECT 1"))
+            db.SetConnString("127.0.0.1", "backend_test")
+            Assert.Contains("backend_test", CStr(GetType(MySql_db_class).GetField("_connectionString", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(db)))
             db.SetConnString(ConnectionString)
             Assert.False(db.Query(""))
             Assert.False(db.QueryCmdScalar(""))

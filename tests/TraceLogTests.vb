@@ -26,7 +26,7 @@ Public Class TraceLogTests
     Public Sub TraceCommandAndTraceExceptionWriteALine()
         Dim command As String = Captured(Sub() TraceLog.TraceCommand(Tokens.TokenCode.None, "orders"))
         Assert.EndsWith(Environment.NewLine, command)
-        Dim failure As String = Captured(Sub() TraceLog.TraceException(New InvalidOperationException("boom")))
+        Dim failure As String = Captured(Sub() TraceLog.TraceException(New InvalidOperationException("{boom}")))
         Assert.EndsWith(Environment.NewLine, failure)
     End Sub
 

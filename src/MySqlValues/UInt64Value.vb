@@ -85,6 +85,7 @@ Namespace MySqlValues
             Next
 
             mValue = BitConverter.ToUInt64(readBuffer, 0)
+            nullFlag = False
             Return Me
         End Function
 

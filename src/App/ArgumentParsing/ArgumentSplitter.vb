@@ -44,6 +44,8 @@ Namespace App.ArgumentParsing
 					openQuote = ch
 				ElseIf ch = "\"c AndAlso m_EscapeEnabled Then
 					escaped = Not escaped
+				Else
+					escaped = False
 				End If
 			Next
 
@@ -70,6 +72,8 @@ Namespace App.ArgumentParsing
 					End If
 					If c = "\"c AndAlso m_EscapeEnabled Then
 						escaped = Not escaped
+					Else
+						escaped = False
 					End If
 				End If
 			Next
@@ -110,6 +114,7 @@ Namespace App.ArgumentParsing
 						End If
 					End If
 					AppendChar(sb, nCo)
+					escaped = False
 				End If
 			Next
 

@@ -26,7 +26,7 @@ Namespace App.Tracing
         End Sub
 
         Public Shared Sub TraceException(ByVal ex As Exception)
-            Dim msg As String = CStr(FormatWithArgs(ConcatStrings(StringDecoder.cr("RQBYAEMARQBQAFQASQBPAE4AOgAgAA=="), GetExceptionMessage(ex)), New Object() {}))
+            Dim msg As String = CStr(FormatWithArgs(ConcatStrings(StringDecoder.cr("RQBYAEMARQBQAFQASQBPAE4AOgAgAA=="), "{0}"), New Object() {GetExceptionMessage(ex)}))
             LogMessage(msg)
         End Sub
 

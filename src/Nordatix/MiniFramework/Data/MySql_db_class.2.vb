@@ -85,7 +85,7 @@ Partial Public Class MySql_db_class
 
             If Debug Then
                 dif = OpeEnd - OpeStart
-                Console.WriteLine(String.Concat(StringDecoder.cr("UQB1AGUAcgB5ACAAUwB1AGMAYwBlAGQAZQBkACAAaQBuACAAewAwAH0AIABtAGkAbABsAGkAcwBlAGMAbwBuAGQAcwA="), Environment.NewLine), dif.Milliseconds)
+                Console.WriteLine(String.Concat(StringDecoder.cr("UQB1AGUAcgB5ACAAUwB1AGMAYwBlAGQAZQBkACAAaQBuACAAewAwAH0AIABtAGkAbABsAGkAcwBlAGMAbwBuAGQAcwA="), Environment.NewLine), dif.TotalMilliseconds)
             End If
 
             Return True
@@ -182,7 +182,7 @@ Partial Public Class MySql_db_class
 
             If Debug Then
                 dif = OpeEnd - OpeStart
-                Console.WriteLine(String.Concat(StringDecoder.cr("UQB1AGUAcgB5ACAAUwB1AGMAYwBlAGQAZQBkACAAaQBuACAAewAwAH0AIABtAGkAbABsAGkAcwBlAGMAbwBuAGQAcwA="), Environment.NewLine), dif.Milliseconds)
+                Console.WriteLine(String.Concat(StringDecoder.cr("UQB1AGUAcgB5ACAAUwB1AGMAYwBlAGQAZQBkACAAaQBuACAAewAwAH0AIABtAGkAbABsAGkAcwBlAGMAbwBuAGQAcwA="), Environment.NewLine), dif.TotalMilliseconds)
             End If
 
             Return True

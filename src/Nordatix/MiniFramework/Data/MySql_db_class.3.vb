@@ -194,6 +194,7 @@ Namespace Nordatix.MiniFramework.Data
                             End If
                         Catch ex As Exception
                             LogException(DirectCast(ConcatFourStrings(StringDecoder.cr("RQBSAFIATwBSACAARwBlAHQASQBuAHMAZQByAHQARgBvAHIAUwBhAHYAZQAoACkAIABtAGUAdABoAG8AZAAhAA0ACgANAAoARQByAHIAbwByACAAdwBoAGkAbABlACAAcAByAG8AYwBlAHMAcwBpAG4AZwAgAGYAaQBlAGwAZAA6AA0ACgAgAE4AYQBtAGUAOgA="), dict(StringDecoder.cr("bgBhAG0AZQA="))(index), StringDecoder.cr("DQAKACAAVAB5AHAAZQA6ACAA"), dict(StringDecoder.cr("dAB5AHAAZQA="))(index)), String), ex)
+                            Return String.Empty
                         End Try
                     End If
                 End If

@@ -303,8 +303,6 @@ Namespace Nordatix.MiniFramework.Data
 
             Me._connectionString = StringDecoder.cr("RABpQTSEQYYlJBUOcgLhWA0O") & Me.DataBase & StringDecoder.cr("OwBEAGEAdABhACAAUwBvAHUAcgBjAGUAPQA=") & Me.Server & StringDecoder.cr("OwBVAHMAZQByACAASQBkAD0A") & Me.Uid & StringDecoder.cr("OwBQAGEAcwBzAHcAbwByAGQAPQA7AA==")
 
-            SetConnString(Me.Server, Me.DataBase, Me.Uid, Me.Password)
-
         End Sub
 
         Public Sub SetConnString() Implements IDataBase.SetConnString
@@ -394,9 +392,9 @@ Namespace Nordatix.MiniFramework.Data
                         _connection.State = ConnectionState.Open Then
 
                         _connection.Close()
-                        _connection.Dispose()
                     End If
 
+                    _connection.Dispose()
 
                 End If
 

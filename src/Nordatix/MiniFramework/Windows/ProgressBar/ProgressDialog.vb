@@ -133,7 +133,7 @@ Public NotInheritable Class ProgressDialog
         End Get
         Set(ByVal value As Integer)
             If Not Me.InvokeRequired Then
-                pbar.Value = Math.Abs(value) Mod pbar.Maximum + 1
+                pbar.Value = Math.Abs(value) Mod (pbar.Maximum + 1)
             Else
                 Me.Invoke(New ProgressValueSetter(Sub(v As Integer) pbar.Value = value), value)
             End If
