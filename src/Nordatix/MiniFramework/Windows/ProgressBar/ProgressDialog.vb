@@ -111,7 +111,7 @@ Public NotInheritable Class ProgressDialog
             If Not Me.InvokeRequired Then
                 Return Me.DialogResult
             Else
-                Return DirectCast(Me.Invoke(New DialogResultGetter(Function() CurrentDialogResult)), System.Windows.Forms.DialogResult)
+                Return DirectCast(Me.Invoke(New DialogResultGetter(Function() Me.CurrentDialogResult)), System.Windows.Forms.DialogResult)
             End If
         End Get
         Set(ByVal value As System.Windows.Forms.DialogResult)
