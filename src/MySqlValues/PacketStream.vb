@@ -16,11 +16,11 @@ Namespace MySqlValues
             baseStream = stream
         End Sub
 
-        Public Sub WriteBytes(ByVal bytes As Byte()) Implements IPacketStream.ow38pDqLy
+        Public Sub WriteBytes(ByVal bytes As Byte()) Implements IPacketStream.WriteBytes
             baseStream.Write(bytes, 0, bytes.Length)
         End Sub
 
-        Public Sub WriteLengthCodedString(ByVal value As String) Implements IPacketStream.kuP5vEBQZ
+        Public Sub WriteLengthCodedString(ByVal value As String) Implements IPacketStream.WriteLengthCodedString
             Dim bytes As Byte() = System.Text.Encoding.UTF8.GetBytes(value)
             WriteLength(bytes.Length)
             WriteBytes(bytes)
@@ -43,7 +43,7 @@ Namespace MySqlValues
             baseStream.Write(BitConverter.GetBytes(length), 0, size)
         End Sub
 
-        Public Function ReadFieldLength() As Long Implements IPacketStream.aoxM0XpuU
+        Public Function ReadFieldLength() As Long Implements IPacketStream.ReadFieldLength
             Dim marker As Integer = ReadByte()
             Select Case marker
                 Case PacketKind.Code251
@@ -67,13 +67,13 @@ Namespace MySqlValues
             Return value
         End Function
 
-        Public Function ReadByte() As Integer Implements IPacketStream.OphOibSRi
+        Public Function ReadByte() As Integer Implements IPacketStream.ReadByte
             Dim value As Integer = baseStream.ReadByte()
             If value < 0 Then Throw New EndOfStreamException()
             Return value
         End Function
 
-        Public Sub Skip(ByVal count As Integer) Implements IPacketStream.okiwpoSfb
+        Public Sub Skip(ByVal count As Integer) Implements IPacketStream.Skip
             For index As Integer = 1 To count
                 ReadByte()
             Next

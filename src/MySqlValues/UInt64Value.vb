@@ -57,9 +57,9 @@ Namespace MySqlValues
             Dim v As ULong = Convert.ToUInt64(val)
 
             If binary Then
-                packet.ow38pDqLy(BitConverter.GetBytes(v))
+                packet.WriteBytes(BitConverter.GetBytes(v))
             Else
-                packet.kuP5vEBQZ(v.ToString())
+                packet.WriteLengthCodedString(v.ToString())
             End If
         End Sub
 
@@ -76,12 +76,12 @@ Namespace MySqlValues
             End If
 
             If length = -1 Then
-                length = packet.aoxM0XpuU()
+                length = packet.ReadFieldLength()
             End If
 
             Array.Clear(readBuffer, 0, readBuffer.Length)
             For i = length - 1 To 0 Step -1
-                readBuffer(i) = CByte(packet.OphOibSRi())
+                readBuffer(i) = CByte(packet.ReadByte())
             Next
 
             mValue = BitConverter.ToUInt64(readBuffer, 0)
@@ -91,8 +91,8 @@ Namespace MySqlValues
 
 
         Public Sub SkipValue(ByVal packet As IPacketStream) Implements IMySqlValue.SkipValue
-            Dim len As Long = packet.aoxM0XpuU()
-            packet.okiwpoSfb(CInt(len))
+            Dim len As Long = packet.ReadFieldLength()
+            packet.Skip(CInt(len))
         End Sub
 
         Public Shared Sub SetDSInfo(ByVal dsTable As DataTable)
