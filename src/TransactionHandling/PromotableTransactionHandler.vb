@@ -27,13 +27,13 @@ Implements IPromotableSinglePhaseNotification, ITransactionPromoter
     Private Sub Rollback(ByVal singlePhaseEnlistment As SinglePhaseEnlistment) Implements IPromotableSinglePhaseNotification.Rollback
         simpleTransaction.Rollback()
         singlePhaseEnlistment.Aborted()
-        connection.ZhRQO2llvT(Nothing)
+        connection.EnlistTransaction(Nothing)
     End Sub
 
     Private Sub SinglePhaseCommit(ByVal singlePhaseEnlistment As SinglePhaseEnlistment) Implements IPromotableSinglePhaseNotification.SinglePhaseCommit
         simpleTransaction.Commit()
         singlePhaseEnlistment.Committed()
-        connection.ZhRQO2llvT(Nothing)
+        connection.EnlistTransaction(Nothing)
     End Sub
 
     Private Function Promote() As Byte() Implements ITransactionPromoter.Promote
