@@ -87,9 +87,9 @@ Namespace SocketStreams
             NativeSockets.connect(Me._socket.Handle, addressBytes, sockaddr.Size)
             Dim lastError As Integer = NativeSockets.WSAGetLastError()
 
-            ' 10035 is WSAEWOULDBLOCK: on a non-blocking socket the connect is still in progress,
+            ' WouldBlock: on a non-blocking socket the connect is still in progress,
             ' so wait for it here.
-            If lastError = 10035 Then
+            If lastError = SocketError.WouldBlock Then
                 'Use the select statement to determine if the 
                 'socket state changed and up to the Timeout value.  
                 'The Socket.Select takes time in microseconds.
@@ -115,7 +115,7 @@ Namespace SocketStreams
             End If
 
             ' Error occured while connecting. 
-            If lastError = 10047 Then
+            If lastError = SocketError.AddressFamilyNotSupported Then
                 ' This code is reported as False; every other code throws.
                 Return False
             End If
