@@ -6,12 +6,12 @@ Imports System.Text
 #Region " ArgumentSplitter "
 Namespace App.ArgumentParsing
 	Class ArgumentSplitter
-		Private m_Source As Object
+		Private m_Source As String
 		Private m_EscapeEnabled As Boolean
 
 #Region " Public Methods "
 		Public Function GetSource() As String
-			Return CStr(m_Source)
+			Return m_Source
 		End Function
 
 		Public Sub SetSource(ByVal value As String)
@@ -23,12 +23,12 @@ Namespace App.ArgumentParsing
 		End Function
 
 		Public Function FindUnquotedIndexFrom(ByVal str As String, ByVal snext As String, ByVal start As Integer) As Integer
-			Dim snow As Integer = IndexOfFrom(str, snext, start)
-			While snow <> -1
-				If Not IsQuoted(str, snow, start) Then Exit While
-				snow = IndexOfFrom(str, snext, snow + 1)
+			Dim found As Integer = str.IndexOf(snext, start)
+			While found <> -1
+				If Not IsQuoted(str, found, start) Then Exit While
+				found = str.IndexOf(snext, found + 1)
 			End While
-			Return snow
+			Return found
 		End Function
 
 		Private Function IsQuoted(ByVal str As String, ByVal position As Integer, ByVal start As Integer) As Boolean
@@ -36,9 +36,9 @@ Namespace App.ArgumentParsing
 			Dim escaped As Boolean = False
 
 			For index As Integer = start To position - 1
-				Dim ch As Char = CharAt(str, index)
-				Dim quoteIndex As Integer = IndexOfChar(m_Source, ch)
-				If quoteIndex > -1 AndAlso openQuote = CharAt(m_Source, quoteIndex) AndAlso Not escaped Then
+				Dim ch As Char = str.Chars(index)
+				Dim quoteIndex As Integer = m_Source.IndexOf(ch)
+				If quoteIndex > -1 AndAlso openQuote = m_Source.Chars(quoteIndex) AndAlso Not escaped Then
 					openQuote = Nothing
 				ElseIf openQuote = Nothing AndAlso quoteIndex > -1 AndAlso Not escaped Then
 					openQuote = ch
@@ -59,10 +59,10 @@ Namespace App.ArgumentParsing
 			Dim openQuote As Char = Nothing
 			Dim escaped As Boolean = False
 
-			For i As Integer = 0 To GetLength(str) - 1
-				Dim c As Char = CharAt(str, i)
-				Dim quoteIndex As Integer = IndexOfChar(m_Source, c)
-				If quoteIndex > -1 AndAlso openQuote = CharAt(m_Source, quoteIndex) AndAlso Not escaped Then
+			For i As Integer = 0 To str.Length - 1
+				Dim c As Char = str.Chars(i)
+				Dim quoteIndex As Integer = m_Source.IndexOf(c)
+				If quoteIndex > -1 AndAlso openQuote = m_Source.Chars(quoteIndex) AndAlso Not escaped Then
 					openQuote = Nothing
 				ElseIf openQuote = Nothing AndAlso quoteIndex > -1 AndAlso Not escaped Then
 					openQuote = c
@@ -81,101 +81,52 @@ Namespace App.ArgumentParsing
 		End Function
 
 		Public Function SplitArguments(ByVal str As String, ByVal seprators As String) As String()
-			Dim alz As New System.Collections.ArrayList
+			Dim arguments As New System.Collections.ArrayList
 			Dim sb As New StringBuilder
 			Dim escaped As Boolean = False
 			Dim openQuote As Char = Nothing
 
-			For x As Integer = 0 To GetLength(str) - 1
-				Dim nCo As Char = CharAt(str, x)
+			For x As Integer = 0 To str.Length - 1
+				Dim ch As Char = str.Chars(x)
 
-				If IndexOfChar(seprators, nCo) <> -1 AndAlso Not escaped Then
+				If seprators.IndexOf(ch) <> -1 AndAlso Not escaped Then
 					If openQuote = Nothing Then
-						If GetBuilderLength(sb) > 0 Then
-							AddItem(alz, sb.ToString())
-							RemoveChars(sb, 0, GetBuilderLength(sb))
+						If sb.Length > 0 Then
+							arguments.Add(sb.ToString())
+							sb.Remove(0, sb.Length)
 						End If
 					Else
-						AppendChar(sb, nCo)
+						sb.Append(ch)
 					End If
-				ElseIf nCo = "\"c AndAlso m_EscapeEnabled Then
+				ElseIf ch = "\"c AndAlso m_EscapeEnabled Then
 					escaped = Not escaped
 				Else
-					Dim quoteIndex As Integer = IndexOfChar(m_Source, nCo)
+					Dim quoteIndex As Integer = m_Source.IndexOf(ch)
 					If Not escaped AndAlso quoteIndex <> -1 Then
 						If quoteIndex Mod 2 = 1 Then
-							If openQuote = CharAt(m_Source, quoteIndex - 1) Then
+							If openQuote = m_Source.Chars(quoteIndex - 1) Then
 								openQuote = Nothing
 							End If
-						ElseIf openQuote = CharAt(m_Source, quoteIndex + 1) Then
+						ElseIf openQuote = m_Source.Chars(quoteIndex + 1) Then
 							openQuote = Nothing
 						ElseIf openQuote = Nothing Then
-							openQuote = nCo
+							openQuote = ch
 						End If
 					End If
-					AppendChar(sb, nCo)
+					sb.Append(ch)
 					escaped = False
 				End If
 			Next
 
-			If GetBuilderLength(sb) > 0 Then
-				AddItem(alz, sb.ToString())
+			If sb.Length > 0 Then
+				arguments.Add(sb.ToString())
 			End If
-			Return CType(ToTypedArray(alz, GetTypeOf(GetType(String).TypeHandle)), String())
+			Return CType(arguments.ToArray(GetType(String)), String())
 
 		End Function
 
 #End Region
 
-#Region " Helpers "
-		Friend Shared Function AlwaysTrue() As Boolean
-			Return True
-		End Function
-
-		Friend Shared Function AlwaysFalse() As Boolean
-			Return False
-		End Function
-
-		Friend Shared Function IndexOfFrom(ByVal text As Object, ByVal value As Object, ByVal start As Integer) As Integer
-			Return CStr(text).IndexOf(CStr(value), start)
-		End Function
-
-		Friend Shared Function CharAt(ByVal text As Object, ByVal index As Integer) As Char
-			Return CStr(text).Chars(index)
-		End Function
-
-		Friend Shared Function IndexOfChar(ByVal text As Object, ByVal value As Char) As Integer
-			Return CStr(text).IndexOf(value)
-		End Function
-
-		Friend Shared Function GetLength(ByVal text As Object) As Integer
-			Return CStr(text).Length
-		End Function
-
-		Friend Shared Function AppendChar(ByVal builder As Object, ByVal value As Char) As Object
-			Return DirectCast(builder, StringBuilder).Append(value)
-		End Function
-
-		Friend Shared Function GetBuilderLength(ByVal builder As Object) As Integer
-			Return DirectCast(builder, StringBuilder).Length
-		End Function
-
-		Friend Shared Function AddItem(ByVal list As Object, ByVal item As Object) As Integer
-			Return DirectCast(list, System.Collections.ArrayList).Add(item)
-		End Function
-
-		Friend Shared Function RemoveChars(ByVal builder As Object, ByVal startIndex As Integer, ByVal length As Integer) As Object
-			Return DirectCast(builder, StringBuilder).Remove(startIndex, length)
-		End Function
-
-		Friend Shared Function GetTypeOf(ByVal handle As RuntimeTypeHandle) As Type
-			Return Type.GetTypeFromHandle(handle)
-		End Function
-
-		Friend Shared Function ToTypedArray(ByVal list As Object, ByVal elementType As Type) As Object
-			Return DirectCast(list, System.Collections.ArrayList).ToArray(elementType)
-		End Function
-#End Region
 	End Class
 End Namespace
 #End Region
