@@ -23,7 +23,7 @@ Namespace App.Timing
 		''' Start counter
 		''' </summary>
 		Public Sub Start()
-			SleepFor(0)
+			System.Threading.Thread.Sleep(0)
 			QueryPerformanceCounter(m_llPerfStart)
 		End Sub
 
@@ -50,18 +50,6 @@ Namespace App.Timing
 			QueryPerformanceFrequency(m_llPerfFreq)
 		End Sub
 #End Region
-
-		Friend Shared Sub SleepFor(ByVal milliseconds As Integer)
-			System.Threading.Thread.Sleep(milliseconds)
-		End Sub
-
-		Friend Shared Function AlwaysTrue() As Boolean
-			Return True
-		End Function
-
-		Friend Shared Function AlwaysFalse() As Boolean
-			Return False
-		End Function
 	End Class
 End Namespace
 #End Region
