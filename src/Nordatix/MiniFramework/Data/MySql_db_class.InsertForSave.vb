@@ -278,8 +278,8 @@ Namespace Nordatix.MiniFramework.Data
         End Function
 
         ''' <summary>The value trimmed and escaped for a quoted SQL literal.</summary>
-        Friend Shared Function CleanupText(ByVal text As Object) As Object
-            Return Global.MySql.Data.MySqlClient.MySqlHelper.EscapeString(CStr(text).Trim())
+        Friend Shared Function CleanupText(ByVal text As String) As String
+            Return Global.MySql.Data.MySqlClient.MySqlHelper.EscapeString(text.Trim())
         End Function
 
         ''' <summary>True when the whole value matches the pattern (Visual Basic's Like).</summary>

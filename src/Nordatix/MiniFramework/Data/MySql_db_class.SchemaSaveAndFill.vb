@@ -126,14 +126,14 @@ Namespace Nordatix.MiniFramework.Data
             Dim keyWhere As String = ""
 
             For index As Integer = 0 To names.Length - 1
-                Dim extra As String() = DirectCast(SplitString(dict(StringDecoder.cr("ZQB4AHQAcgBhAA=="))(index), New Char() {CharFromString(StringDecoder.cr("IAA="))}), String())
+                Dim extra As String() = dict(StringDecoder.cr("ZQB4AHQAcgBhAA=="))(index).Split(New Char() {StringDecoder.cr("IAA=").Chars(0)})
                 Dim fld As FieldInfo = objdb.GetType().GetField(names(index), BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.NonPublic)
                 If fld Is Nothing OrElse Array.IndexOf(extra, StringDecoder.cr("YQB1AHQAbwBfAGkAbgBjAHIAZQBtAGUAbgB0AA==")) >= 0 OrElse
                     String.IsNullOrEmpty(dict(StringDecoder.cr("dAB5AHAAZQA="))(index).Trim()) Then
                     Continue For
                 End If
 
-                Dim assignment As String = QuoteName(names(index)) & " = " & SqlLiteral(GetFieldValue(fld, objdb), CleanUp)
+                Dim assignment As String = QuoteName(names(index)) & " = " & SqlLiteral(fld.GetValue(objdb), CleanUp)
                 assignments.Add(assignment)
                 If dict("key")(index) = "PRI" AndAlso keyWhere = "" Then keyWhere = assignment
             Next
@@ -161,7 +161,7 @@ Namespace Nordatix.MiniFramework.Data
             Else
                 text = Convert.ToString(value, CultureInfo.InvariantCulture)
             End If
-            Return "'" & CStr(If(CleanUp, CleanupText(text), MySqlHelper.EscapeString(text))) & "'"
+            Return "'" & If(CleanUp, CleanupText(text), MySqlHelper.EscapeString(text)) & "'"
         End Function
 
 #End Region
