@@ -39,7 +39,7 @@ Namespace App.Timing
 		''' </summary>
 		''' <returns>Elapsed time in seconds</returns>
 		Public Function GetElapsedSeconds() As Double
-			Return CDbl(m_llPerfStop - m_llPerfStart) / CDbl(m_llPerfFreq)
+			Return (m_llPerfStop - m_llPerfStart) / m_llPerfFreq
 		End Function
 
 #Region "Construction and Destruction"

@@ -60,7 +60,7 @@ Partial Public Class MySql_db_class
 
             ' If the command object hasn't been created then do it now
             If _command Is Nothing Then
-                _command = New MySqlCommand(Query, CType(_connection, MySqlConnection))
+                _command = New MySqlCommand(Query, _connection)
             Else
                 _command.Connection = _connection
                 ' Set the Query string inside the command object
@@ -151,7 +151,7 @@ Partial Public Class MySql_db_class
 
             ' If the command object hasn't been created then do it now
             If _command Is Nothing Then
-                _command = New MySqlCommand(QueryText, CType(_connection, MySqlConnection))
+                _command = New MySqlCommand(QueryText, _connection)
             Else
                 _command.Connection = _connection
                 ' Set the Query string inside the command object
@@ -387,7 +387,7 @@ Partial Public Class MySql_db_class
         i = 0
         Try
             While i < pos AndAlso _dataReader.Read() = True
-                i = (i + 1)
+                i += 1
             End While
 
             'EOF before the position

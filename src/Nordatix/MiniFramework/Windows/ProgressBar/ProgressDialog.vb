@@ -99,9 +99,7 @@ Public NotInheritable Class ProgressDialog
             If Not Me.InvokeRequired Then
                 Return (DirectCast(btnStop.Tag, System.Windows.Forms.DialogResult) = System.Windows.Forms.DialogResult.Cancel)
             Else
-                Dim Result As Boolean
-                Result = DirectCast(Me.Invoke(New CancelledGetter(Function() Me.WasCancelled)), Boolean)
-                Return Result
+                Return DirectCast(Me.Invoke(New CancelledGetter(Function() Me.WasCancelled)), Boolean)
             End If
         End Get
     End Property

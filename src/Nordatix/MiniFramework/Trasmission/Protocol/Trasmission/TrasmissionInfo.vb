@@ -64,9 +64,9 @@ Public Class TrasmissionInfo
             ' Each type goes to its own field without clearing the other one. Nothing or any other
             ' type clears both.
             If TypeOf value Is SerialPort Then
-                LowLevelSerialTrasmissionObject = DirectCast(value, SerialPort)
+                LowLevelSerialTrasmissionObject = value
             ElseIf TypeOf value Is Socket Then
-                LowLevelSocketTrasmissionObject = DirectCast(value, Socket)
+                LowLevelSocketTrasmissionObject = value
             Else
                 LowLevelSocketTrasmissionObject = Nothing
                 LowLevelSerialTrasmissionObject = Nothing
